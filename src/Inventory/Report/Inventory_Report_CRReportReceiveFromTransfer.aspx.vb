@@ -339,7 +339,7 @@ Partial Class Inventory_Report_CRReportReceiveFromTransfer
             companyID = docData.VendorGroupShopID
         End If
 
-        If ClsWebInventory.Company.CompanyInfo(objDB, objCnn, docData.DocumentShopID, cmpData, strResultText) Then
+        If ClsWebInventory.Company.CompanyInfo(objDB, objCnn, companyID, cmpData, strResultText) Then
             rowCmp = dtCompany.NewRow
             If cmpSameAsShop = False Then
                 rowCmp("CompanyName") = cmpData.CompanyName
