@@ -3,7 +3,6 @@
 ' table and row of the data source as XML into the response, then ends the response (Mono's
 ' Response.End does not always stop the page, so what the page writes after it is suppressed).
 Imports System.IO
-Imports System.Data
 Imports System.Web
 
 Namespace CrystalDecisions.Shared
