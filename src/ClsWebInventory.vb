@@ -7,7 +7,7 @@ Namespace ClsWebInventory
     End Class
 
     Public Class Vendor_Data
-        Public VendorCode, VendorName, VendorAddress2, VendorCity, VendorProvinceName, VendorZipCode, VendorTelephone, VendorFax As String
+        Public VendorCode, VendorName, VendorAddress1, VendorAddress2, VendorCity, VendorProvinceName, VendorZipCode, VendorTelephone, VendorFax As String
         Public VendorTermOfPayment, VendorCreditDay As Integer
     End Class
 
@@ -60,7 +60,7 @@ Namespace ClsWebInventory
             End If
             Dim row As DataRow = dt.Rows(0)
             venData = New Vendor_Data With {.VendorCode = row("VendorCode").ToString, .VendorName = row("VendorName").ToString,
-                .VendorAddress2 = row("VendorAddress2").ToString, .VendorCity = row("VendorCity").ToString,
+                .VendorAddress1 = row("VendorAddress1").ToString, .VendorAddress2 = row("VendorAddress2").ToString, .VendorCity = row("VendorCity").ToString,
                 .VendorProvinceName = row("VendorProvinceName").ToString, .VendorZipCode = row("VendorZipCode").ToString,
                 .VendorTelephone = row("VendorTelephone").ToString, .VendorFax = row("VendorFax").ToString,
                 .VendorTermOfPayment = CInt(row("VendorTermOfPayment")), .VendorCreditDay = CInt(row("VendorCreditDay"))}

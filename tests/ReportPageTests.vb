@@ -19,6 +19,7 @@ Public Class ReportPageTests
         Assert.Equal("RT-0007", header.<DocumentNumber>.Value)
         Assert.Equal("Weekly stock(Document Status : Working)", header.<DocumentNote>.Value)
         Assert.Equal("Central Warehouse", header.<VendorName>.Value)
+        Assert.Equal("  99/1 Sukhumvit Rd  12 Moo 3  Bang Na  Bangkok  10260", header.<VendorAddress1>.Value)
         Assert.Equal("Main Store", header.<ToInventoryName>.Value)
         Assert.Equal("Warehouse A", header.<FromInventoryName>.Value)
         Assert.Equal("Somchai  Jaidee", header.<InsertBy>.Value)
@@ -34,9 +35,10 @@ Public Class ReportPageTests
     End Sub
 
     <Fact>
-    Public Sub ReturnsNoReportForADocumentThatDoesNotExist()
+    Public Sub ShowsWhyThereIsNoReport()
         Dim page As String = RequestReport("LangID=1&DocumentID=999")
         Assert.DoesNotContain("<Report", page)
-        Assert.Contains("<form", page)
+        Assert.Contains("Document 999 of shop 1 not found", page)
+        Assert.Contains("Integer", RequestReport("LangID=1&DocumentID=x"))
     End Sub
 End Class

@@ -7,7 +7,7 @@ INSERT INTO Document (DocumentID, ShopID, DocumentTypeID, DocumentNumber, Docume
 INSERT INTO Material VALUES (1, 'M001', 'Rice 5 kg', 'Bag'), (2, 'M002', 'Fish sauce', 'Bottle');
 INSERT INTO DocDetail (DocumentID, ShopID, MaterialID, Amount, PricePerUnit, MaterialDiscount, MaterialVAT)
   VALUES (7, 1, 1, 10, 150.50, 5, 105), (7, 1, 2, 3, 20, 0, 4.20);
-INSERT INTO Vendor VALUES (5, 'V05', 'Central Warehouse', '12 Moo 3', 'Bang Na', 'Bangkok', '10260', '02-111-2222', NULL, 2, 30);
+INSERT INTO Vendor VALUES (5, 'V05', 'Central Warehouse', '99/1 Sukhumvit Rd', '12 Moo 3', 'Bang Na', 'Bangkok', '10260', '02-111-2222', NULL, 2, 30);
 INSERT INTO ProductLevel VALUES (1, 'Main Store'), (2, 'Warehouse A');
 INSERT INTO StaffRoleInventory VALUES (2, 1), (2, 2);
 INSERT INTO Staffs VALUES (2, 'Somchai', 'Jaidee');

@@ -54,6 +54,7 @@ CREATE TABLE IF NOT EXISTS Vendor (
   VendorID INT NOT NULL PRIMARY KEY,
   VendorCode VARCHAR(50),
   VendorName VARCHAR(255),
+  VendorAddress1 VARCHAR(255),
   VendorAddress2 VARCHAR(255),
   VendorCity VARCHAR(100),
   VendorProvinceName VARCHAR(100),

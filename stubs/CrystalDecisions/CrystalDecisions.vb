@@ -19,6 +19,7 @@ End Namespace
 
 Namespace CrystalDecisions.CrystalReports.Engine
     Public Class ReportDocument
+        Inherits System.ComponentModel.Component
         Private reportPath As String
         Private dataSource As DataSet
 

@@ -85,16 +85,19 @@ Partial Class Inventory_Report_CRReportReceiveFromTransfer
             If LoadNewDocument(CInt(Request.QueryString("DocumentShopID")), CInt(Request.QueryString("DocumentID")), 0, 0, strResultText) Then
                 Dim ds As DataSet
                 ds = GenarateDataset()
-                Dim report As New ReportDocument
+                Using report As New ReportDocument
 
-                CrReport.Visible = False
-                report.Load(crPath)
-                report.SetDataSource(ds)
-                report.ExportToHttpResponse(ExportFormatType.PortableDocFormat, Response, False, "Document")
+                    CrReport.Visible = False
+                    report.Load(crPath)
+                    report.SetDataSource(ds)
+                    report.ExportToHttpResponse(ExportFormatType.PortableDocFormat, Response, False, "Document")
+                End Using
+            Else
+                Response.Write(Server.HtmlEncode(strResultText))
             End If
 
-        Catch ex As Exception
-
+        Catch ex As Exception When Not TypeOf ex Is Threading.ThreadAbortException
+            Response.Write(Server.HtmlEncode(ex.Message))
         End Try
     End Sub
 
@@ -203,6 +206,7 @@ Partial Class Inventory_Report_CRReportReceiveFromTransfer
             Dim str1 As String = ""
             rowHeader("VendorCode") = venData.VendorCode
             rowHeader("VendorName") = venData.VendorName
+            str1 = str1 & "  " & venData.VendorAddress1.Replace(";", " ")
             str1 = str1 & "  " & venData.VendorAddress2.Replace(";", " ")
             str1 = str1 & "  " & venData.VendorCity.Replace(";", " ")
             str1 = str1 & "  " & venData.VendorProvinceName.Replace(";", " ")
@@ -234,7 +238,7 @@ Partial Class Inventory_Report_CRReportReceiveFromTransfer
             rowHeader("VendorCreditDay") = ""
         End If
 
-        If ClsWebInventory.Shops.GetInventoryView(objDB, objCnn, docData.DocumentRefShopID, shopData, strResultText) Then
+        If ClsWebInventory.Shops.GetInventoryView(objDB, objCnn, docData.DocumentShopID, shopData, strResultText) Then
             rowHeader("InventoryName") = shopData.ProductLevelName
         Else
             rowHeader("InventoryName") = ""
