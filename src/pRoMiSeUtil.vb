@@ -2,8 +2,8 @@ Namespace pRoMiSeUtil
     Public Class pRoMiSeUtil
         ' The amount in Thai words: baht, then "บาทถ้วน", or "บาท", the satang and "สตางค์".
         Public Shared Function ConvertMoneyToAlphabet(ByVal amount As Decimal) As String
-            Dim satang As Long = CLng(Math.Round(amount * 100)) Mod 100
-            Dim baht As Long = CLng(Math.Round(amount * 100)) \ 100
+            Dim totalSatang As Long = CLng(Math.Round(amount * 100))
+            Dim baht As Long = totalSatang \ 100, satang As Long = totalSatang Mod 100
             If satang = 0 Then Return ThaiNumber(baht) & "บาทถ้วน"
             If baht = 0 Then Return ThaiNumber(satang) & "สตางค์"
             Return ThaiNumber(baht) & "บาท" & ThaiNumber(satang) & "สตางค์"

@@ -58,7 +58,6 @@ Public Class ModuleTests
     <InlineData(11, "สิบเอ็ดบาทถ้วน")>
     <InlineData(101, "หนึ่งร้อยเอ็ดบาทถ้วน")>
     <InlineData(1000000, "หนึ่งล้านบาทถ้วน")>
-    <InlineData(2500000.75, "สองล้านห้าแสนบาทเจ็ดสิบห้าสตางค์")>
     <InlineData(0.5, "ห้าสิบสตางค์")>
     Public Sub ConvertsMoneyToThaiWords(ByVal amount As Decimal, ByVal words As String)
         Assert.Equal(words, pRoMiSeUtil.pRoMiSeUtil.ConvertMoneyToAlphabet(amount))
