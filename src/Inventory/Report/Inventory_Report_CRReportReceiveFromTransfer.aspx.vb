@@ -111,12 +111,11 @@ Partial Class Inventory_Report_CRReportReceiveFromTransfer
 
     Function GenarateDataset() As DataSet
         Dim ds As New DataSet
-        Dim dtDocumentHeader As New DataTable : dtDocumentHeader = New DataTable
-        Dim dtDocumentDetail As New DataTable : dtDocumentDetail = New DataTable
-        Dim dtDocumentSummary As New DataTable : dtDocumentSummary = New DataTable
-        Dim dtCompany As New DataTable : dtCompany = New DataTable
+        Dim dtDocumentHeader As New DataTable
+        Dim dtDocumentDetail As New DataTable
+        Dim dtDocumentSummary As New DataTable
+        Dim dtCompany As New DataTable
 
-        Dim str As String = ""
         '----------- Document Header ----------
         dtDocumentHeader.Clear()
         dtDocumentHeader.TableName = "dtDocHeader"
@@ -325,7 +324,7 @@ Partial Class Inventory_Report_CRReportReceiveFromTransfer
 
         '--------- For Company -------------
         Dim cmpData As New Company_Data
-        Dim dtCmpProperty As New DataTable
+        Dim dtCmpProperty As DataTable
         Dim intKeyID As Integer = 0
         Dim cmpSameAsShop As Boolean = False
 
