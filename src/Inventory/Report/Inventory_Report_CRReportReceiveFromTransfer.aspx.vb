@@ -298,11 +298,11 @@ Partial Class Inventory_Report_CRReportReceiveFromTransfer
             For i = 0 To docData.DocDetailList.Count - 1
                 rowDetail = dtDocumentDetail.NewRow
                 rowDetail("No") = i + 1
-                rowDetail("MaterialCode") = docData.DocDetailList(i).MaterialCode.ToString
-                rowDetail("MaterialName") = docData.DocDetailList(i).MaterialName.ToString
+                rowDetail("MaterialCode") = docData.DocDetailList(i).MaterialCode
+                rowDetail("MaterialName") = docData.DocDetailList(i).MaterialName
                 rowDetail("Amount") = docData.DocDetailList(i).Amount
                 rowDetail("PricePerUnit") = docData.DocDetailList(i).PricePerUnit
-                rowDetail("UnitName") = docData.DocDetailList(i).UnitName.ToString
+                rowDetail("UnitName") = docData.DocDetailList(i).UnitName
                 rowDetail("MaterialDiscount") = docData.DocDetailList(i).MaterialDiscount
                 rowDetail("MaterialVAT") = docData.DocDetailList(i).MaterialVAT
                 rowDetail("MaterialNetPrice") = docData.DocDetailList(i).MaterialNetPrice
@@ -318,7 +318,7 @@ Partial Class Inventory_Report_CRReportReceiveFromTransfer
         rowSummary("NetPrice") = docData.DocSummary.NetPrice
         rowSummary("TotalVAT") = docData.DocSummary.TotalVAT
         rowSummary("GrandTotal") = docData.DocSummary.GrandTotal
-        rowSummary("GrandTotalText") = (pRoMiSeUtil.pRoMiSeUtil.ConvertMoneyToAlphabet(docData.DocSummary.GrandTotal))
+        rowSummary("GrandTotalText") = pRoMiSeUtil.pRoMiSeUtil.ConvertMoneyToAlphabet(docData.DocSummary.GrandTotal)
         dtDocumentSummary.Rows.Add(rowSummary)
         ds.Tables.Add(dtDocumentSummary)
 
@@ -346,13 +346,13 @@ Partial Class Inventory_Report_CRReportReceiveFromTransfer
             rowCmp = dtCompany.NewRow
             If cmpSameAsShop = False Then
                 rowCmp("CompanyName") = cmpData.CompanyName
-                rowCmp("CompanyAddress") = (cmpData.CompanyAddress1 & " " & cmpData.CompanyAddress2 & " " & cmpData.CompanyCity & " " & cmpData.CompanyProvinceName & " " & cmpData.CompanyZipCode)
+                rowCmp("CompanyAddress") = cmpData.CompanyAddress1 & " " & cmpData.CompanyAddress2 & " " & cmpData.CompanyCity & " " & cmpData.CompanyProvinceName & " " & cmpData.CompanyZipCode
                 rowCmp("CompanyTelephone") = cmpData.CompanyTelephone
                 rowCmp("CompanyFax") = cmpData.CompanyFax
                 rowCmp("CompanyTaxId") = cmpData.CompanyTaxID
             Else
                 rowCmp("CompanyName") = cmpData.DeliveryName
-                rowCmp("CompanyAddress") = (cmpData.DeliveryAddress1 & " " & cmpData.DeliveryAddress2 & " " & cmpData.DeliveryCity & " " & cmpData.DeliveryProvince & " " & cmpData.DeliveryZipCode)
+                rowCmp("CompanyAddress") = cmpData.DeliveryAddress1 & " " & cmpData.DeliveryAddress2 & " " & cmpData.DeliveryCity & " " & cmpData.DeliveryProvince & " " & cmpData.DeliveryZipCode
                 rowCmp("CompanyTelephone") = cmpData.DeliveryTelephone
                 rowCmp("CompanyFax") = cmpData.DeliveryFax
                 rowCmp("CompanyTaxId") = cmpData.CompanyTaxID
